@@ -338,6 +338,8 @@ Public Class Form1
     Private Sub NumericUpDownSpacing_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDownSpacing.ValueChanged
         If CheckBoxUnderline.Checked Then
             UpdatePreview()
+        ElseIf UsedFont IsNot Nothing Then
+            UsedFont.Spacing = NumericUpDownSpacing.Value
         End If
     End Sub
 

@@ -212,11 +212,11 @@ Public Class ProportionalFont
             DrawGraphics.DrawString(Character, DrawFont, Brushes.White, New Point(0, 0))
         End If
 
-        ' Both bounds are upper bounds, giving HighestX - LowestX + 1 columns and Height + 1
-        ' rows starting at row YStart. Example: ink in columns 2 to 6 gives 5 columns.
-        Dim CharData(HighestX - LowestX, Height) As Boolean
+        ' Both bounds are upper bounds, giving HighestX - LowestX + 1 columns and Height rows
+        ' starting at row YStart. Example: ink in columns 2 to 6 gives 5 columns.
+        Dim CharData(HighestX - LowestX, Height - 1) As Boolean
         For X As Integer = LowestX To HighestX
-            For Y As Integer = YStart To YStart + Height
+            For Y As Integer = YStart To YStart + Height - 1
                 CharData(X - LowestX, Y - YStart) = IsPixelSet(DrawBitmap.GetPixel(X, Y), Threshold)
             Next
         Next
@@ -310,7 +310,7 @@ Public Class ProportionalFont
         Dim BitsLeft As Integer
         Dim CurrentData As Integer = 0
         Dim PixelData(Width - 1, Height - 1) As Boolean
-        Do While CurrentY < Height - 1
+        Do While CurrentY < Height
             For CurrentX As Integer = 0 To Width - 1
                 'get current byte
                 CurrentByte = Data(CurrentData)
