@@ -36,7 +36,11 @@ Namespace Global.AutoUpdaterDotNET
                                    Program.Name, MessageBoxButtons.YesNo) <> DialogResult.Yes Then Return
                 Dim NewProgram As String = Path.Combine(Path.GetTempPath, Program.Name & ".exe")
                 Client.DownloadFile(Feed.SelectSingleNode("//url").InnerText.Trim, NewProgram)
-                Process.Start(NewProgram, Arguments)
+                ' Under Mono the copy finds the program's libraries through MONO_PATH.
+                Dim Info As New ProcessStartInfo(NewProgram, Arguments)
+                Info.UseShellExecute = False
+                Info.EnvironmentVariables("MONO_PATH") = AppDomain.CurrentDomain.BaseDirectory
+                Process.Start(Info)
                 Environment.Exit(0)
             Catch ex As Exception
             End Try
