@@ -26,8 +26,10 @@ Public Class FormTests
         Return NewForm
     End Function
 
+    Private Shared ReadOnly UsedFontField As FieldInfo = GetType(Form1).GetField("UsedFont", BindingFlags.NonPublic Or BindingFlags.Instance)
+
     Private Shared Function UsedFont(ByVal Shown As Form1) As ProportionalFont
-        Return CType(GetType(Form1).GetField("UsedFont", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Shown), ProportionalFont)
+        Return CType(UsedFontField.GetValue(Shown), ProportionalFont)
     End Function
 
     Private Shared Sub Raise(ByVal Target As Control, ByVal Handler As String, ByVal Args As EventArgs)
@@ -189,7 +191,7 @@ Public Class FormTests
         Using Other As Form1 = ShowForm()
             ' As ButtonOpenFont_Click does once its dialog is answered.
             Dim Opened As ProportionalFont = ProportionalFont.OpenFromFile(FileName)
-            GetType(Form1).GetField("UsedFont", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Other, Opened)
+            UsedFontField.SetValue(Other, Opened)
             GetType(Form1).GetMethod("UpdatePreview", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Other, {False})
             Assert.Equal("DejaVu Sans", CType(Other.ComboBoxFont.SelectedItem, Drawing.Font).Name)
             Assert.Equal(14D, Other.NumericUpDownHeight.Value)
