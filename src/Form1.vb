@@ -279,9 +279,9 @@ Public Class Form1
                 Else
                     ComboBoxFont.SelectedItem = Nothing
                 End If
-                If CBool(FontStyle And Drawing.FontStyle.Bold) Then CheckBoxBold.Checked = True
-                If CBool(FontStyle And Drawing.FontStyle.Italic) Then CheckBoxItalic.Checked = True
-                If CBool(FontStyle And Drawing.FontStyle.Underline) Then CheckBoxUnderline.Checked = True
+                CheckBoxBold.Checked = CBool(FontStyle And Drawing.FontStyle.Bold)
+                CheckBoxItalic.Checked = CBool(FontStyle And Drawing.FontStyle.Italic)
+                CheckBoxUnderline.Checked = CBool(FontStyle And Drawing.FontStyle.Underline)
                 TextBoxCharset.Text = SelectedFontInfo.Charset
                 UpdateCharSetRanges()
             End If
@@ -348,7 +348,9 @@ Public Class Form1
             Dim CharToEdit As ProportionalFont.CharData = UsedFont.Chars(ListBoxCharset.SelectedIndex)
             PanelCharEditor.Invalidate()
             TextBoxCharWidth.Text = CharToEdit.Width
+            SuspendUpdate = True
             NumericUpDownCharConvertThreshold.Value = CharToEdit.Threshold
+            SuspendUpdate = False
         End If
     End Sub
 
@@ -438,6 +440,7 @@ Public Class Form1
             Dim ChangedChar As ProportionalFont.CharData = UsedFont.Chars(ListBoxCharset.SelectedIndex)
             ChangedChar.Threshold = NumericUpDownCharConvertThreshold.Value
             UsedFont.UpdateChar(ChangedChar)
+            TextBoxCharWidth.Text = ChangedChar.Width
             PanelCharEditor.Invalidate()
         End If
     End Sub

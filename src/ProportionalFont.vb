@@ -191,13 +191,14 @@ Public Class ProportionalFont
             HighestX = LowestX - 1
             LowestX = 0
         End If
-        ' Underlined glyphs grow by Spacing so the underline runs on into the gap. The second
-        ' bitmap is widened by Spacing to hold it.
-        If DrawFont.Underline Then HighestX += Spacing
+        ' Underlined glyphs grow by a positive Spacing so the underline runs on into the gap.
+        ' The second bitmap is widened by that Spacing to hold it, and is tall enough for the
+        ' font's row band.
+        If DrawFont.Underline And Spacing > 0 Then HighestX += Spacing
         DrawBitmap.Dispose()
 
-        DrawBitmap = New Bitmap(CInt(MeasureSize.Width + 0.5F) + 1 + Spacing, _
-                                CInt(MeasureSize.Height + 0.5F) + 1)
+        DrawBitmap = New Bitmap(CInt(MeasureSize.Width + 0.5F) + 1 + Math.Max(Spacing, 0), _
+                                Math.Max(CInt(MeasureSize.Height + 0.5F) + 1, YStart + Height))
         DrawGraphics = Graphics.FromImage(DrawBitmap)
 
         ' This pass draws with DrawFont, so any underline is part of the stored pixels.
@@ -231,7 +232,8 @@ Public Class ProportionalFont
     ''' <summary>
     ''' Draws the whole charset once and finds the topmost and bottommost inked rows at the
     ''' default threshold. YStart receives the top row and the result is the row span. Example:
-    ''' ink in rows 3 to 14 gives YStart 3 and height 12.
+    ''' ink in rows 3 to 14 gives YStart 3 and height 12. With no ink the band is the whole
+    ''' bitmap.
     ''' </summary>
     Private Shared Function GetMaxHeight(ByVal DrawFont As System.Drawing.Font, _
                                          ByVal Charset As String, _
@@ -258,6 +260,10 @@ Public Class ProportionalFont
             Next
         Next
         DrawGraphics.Dispose()
+        If HighestY < YStart Then
+            YStart = 0
+            HighestY = DrawBitmap.Height - 1
+        End If
         Return (HighestY - YStart) + 1
     End Function
 

@@ -140,7 +140,20 @@ Public Class FormTests
         Form.NumericUpDownCharConvertThreshold.Value = 250
         Assert.Equal(250, Glyph.Threshold)
         Assert.True(CountPixels(Glyph) > Pixels)
+        Assert.Equal(Glyph.Width.ToString, Form.TextBoxCharWidth.Text)
         Assert.Equal(127, UsedFont(Form).Chars(0).Threshold)
+    End Sub
+
+    <Fact>
+    Public Sub SelectingAGlyphAgainKeepsItsEdits()
+        Form.TextBoxCharsetRanges.Text = "65-66"
+        Form.ListBoxCharset.SelectedIndex = 0
+        Raise(Form.PanelCharEditor, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Form.ListBoxCharset.SelectedIndex = 1
+        Form.NumericUpDownCharConvertThreshold.Value = 200
+        Form.ListBoxCharset.SelectedIndex = 0
+        Assert.True(UsedFont(Form).Chars(0).PixelData(0, 0))
+        Assert.Equal(127D, Form.NumericUpDownCharConvertThreshold.Value)
     End Sub
 
     <Fact>
@@ -174,6 +187,29 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub NegativeSpacingRendersEveryGlyph()
+        SelectFont("DejaVu Sans")
+        Form.NumericUpDownSpacing.Value = -1
+        Form.NumericUpDownHeight.Value = 13
+        Assert.Equal(95, UsedFont(Form).Chars.Count)
+        Form.NumericUpDownSpacing.Value = -3
+        Form.CheckBoxUnderline.Checked = True
+        Assert.Equal(95, UsedFont(Form).Chars.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CharsetsWithTallOrNoInkRender()
+        SelectFont("DejaVu Sans")
+        Form.ComboBoxCharsetRanges.SelectedIndex = 1
+        Assert.Equal(224, UsedFont(Form).Chars.Count)
+        For Each Ranges As String In {"9-65", "32"}
+            Form.TextBoxCharsetRanges.Text = Ranges
+            Assert.Equal(Form.TextBoxCharset.Text.Length, UsedFont(Form).Chars.Count)
+        Next
+        Assert.True(UsedFont(Form).Height > 0)
+    End Sub
+
+    <Fact>
     Public Sub OpenBringsBackSettingsAndEdits()
         SelectFont("DejaVu Sans")
         Form.NumericUpDownHeight.Value = 14
@@ -189,6 +225,7 @@ Public Class FormTests
         UsedFont(Form).SaveToFile(FileName)
 
         Using Other As Form1 = ShowForm()
+            Other.CheckBoxBold.Checked = True
             ' As ButtonOpenFont_Click does once its dialog is answered.
             Dim Opened As ProportionalFont = ProportionalFont.OpenFromFile(FileName)
             UsedFontField.SetValue(Other, Opened)
