@@ -430,9 +430,9 @@ Public Class ProportionalFont
         ' RLE gives 1 + 15 + 32 = 48. The RLE bit stays separate only while Spacing + 15 is
         ' below 32.
         DataByte = CByte(Spacing + &HF)
-        ' Underlined glyphs already hold the spacing inside their width, so the stored spacing
-        ' drops to zero.
-        If DrawFont.Underline Then DataByte = CByte(DataByte - Spacing)
+        ' Underlined glyphs already hold a positive spacing inside their width, so the stored
+        ' spacing then drops to zero.
+        If DrawFont.Underline And Spacing > 0 Then DataByte = CByte(DataByte - Spacing)
         If RLEDoesSomething Then DataByte = CByte(DataByte + &H20)
         Dim OutputStream As New System.IO.FileStream(Filename, FileMode.Create, FileAccess.Write)
         If Not BinaryFile Then
@@ -611,9 +611,9 @@ Public Class ProportionalFont
                 Dim CharSpacing As Integer = GetNextDataByteFromFile(Reader)
                 Dim UseRLE As Boolean = False
                 If (CharSpacing And &H20) Then UseRLE = True
-                ' The "Spacing: Npx" comment is preferred because underlined fonts store zero
-                ' spacing in the flag byte. This must directly follow reading that byte, since
-                ' the comment belongs to the last line read.
+                ' The "Spacing: Npx" comment is preferred because underlined fonts with a positive
+                ' spacing store zero in the flag byte. This must directly follow reading that
+                ' byte, since the comment belongs to the last line read.
                 If Not Integer.TryParse(DataByteLineComment.Split(CChar(":"))(1).Trim _
                                         .TrimEnd(CChar("p"), CChar("x")), _
                                         CharSpacing) Then

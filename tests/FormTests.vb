@@ -195,6 +195,9 @@ Public Class FormTests
         Form.NumericUpDownSpacing.Value = -3
         Form.CheckBoxUnderline.Checked = True
         Assert.Equal(95, UsedFont(Form).Chars.Count)
+        Form.TextBoxCharsetRanges.Text = "65-66"
+        UsedFont(Form).SaveToFile(Path.Combine(Folder, "negative.inc"))
+        Assert.Matches("^Data 12 +' Spacing: -3px$", File.ReadAllLines(Path.Combine(Folder, "negative.inc"))(2))
     End Sub
 
     <Fact>
