@@ -65,7 +65,7 @@ Public Class Form1
 
         'Autoupdater
         AutoUpdaterDotNET.AutoUpdater.Arguments = "/update """ & Path.Combine(My.Application.Info.DirectoryPath, My.Application.Info.AssemblyName & ".exe") & """"
-        AutoUpdaterDotNET.AutoUpdater.Start("http://www.fontupdates.example/downloads/fontconverter/updates.xml")
+        AutoUpdaterDotNET.AutoUpdater.Start("https://www.fontupdates.example/downloads/fontconverter/updates.xml")
     End Sub
 
     Private Sub BindComboBox()
@@ -98,6 +98,7 @@ Public Class Form1
         If e.State And DrawItemState.Focus Then
             e.DrawFocusRectangle()
         End If
+        If e.Index < 0 Then Exit Sub
 
         Dim brush As Brush = Nothing
         Try
@@ -144,12 +145,13 @@ Public Class Form1
     End Sub
 
     Private Sub UpdateCharSetRanges()
+        Dim MyEnc As Encoding = Encoding.GetEncoding("ibm850")
         Dim ActualChar As Byte = 0
         Dim StartCode As Byte = 0
         Dim EndCode As Integer = 0
         Dim NewCharSetRanges As String = ""
         For i As Integer = 0 To TextBoxCharset.Text.Length - 1
-            ActualChar = Asc(TextBoxCharset.Text.Substring(i, 1))
+            ActualChar = MyEnc.GetBytes(TextBoxCharset.Text.Substring(i, 1))(0)
             If EndCode <> ActualChar Then
                 If StartCode <> 0 Then
                     If StartCode = EndCode - 1 Then
@@ -158,7 +160,7 @@ Public Class Form1
                         NewCharSetRanges += StartCode & "-" & EndCode - 1 & ", "
                     End If
                 End If
-                StartCode = Asc(TextBoxCharset.Text.Substring(i, 1))
+                StartCode = MyEnc.GetBytes(TextBoxCharset.Text.Substring(i, 1))(0)
             End If
             EndCode = ActualChar + 1
         Next
@@ -452,10 +454,11 @@ Public Class Form1
     Private Sub ButtonLibraryExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonLibraryExport.Click
         If FolderBrowserDialogBascomExport.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             Try
-                Dim s As Stream = Assembly.GetExecutingAssembly.GetManifestResourceStream("FontConverter.ProportionalFont.inc")
-                Dim fs As FileStream = New FileStream(Path.Combine(FolderBrowserDialogBascomExport.SelectedPath, "ProportionalFont.inc"), FileMode.Create, FileAccess.Write)
-                s.CopyTo(fs)
-                fs.Close()
+                Using s As Stream = Assembly.GetExecutingAssembly.GetManifestResourceStream("FontConverter.ProportionalFont.inc"), _
+                      fs As FileStream = New FileStream(Path.Combine(FolderBrowserDialogBascomExport.SelectedPath, "ProportionalFont.inc"), FileMode.Create, FileAccess.Write)
+                    s.CopyTo(fs)
+                    fs.Close()
+                End Using
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             End Try

@@ -152,6 +152,7 @@ Public Class ProportionalFont
         Else
             MeasureSize = DrawGraphics.MeasureString(Character, MeasureFont)
         End If
+        DrawGraphics.Dispose()
         DrawBitmap.Dispose()
         DrawBitmap = New Bitmap(CInt(MeasureSize.Width + 0.5F) + 1, _
                                 CInt(MeasureSize.Height + 0.5F) + 1)
@@ -195,6 +196,7 @@ Public Class ProportionalFont
         ' The second bitmap is widened by that Spacing to hold it, and is tall enough for the
         ' font's row band.
         If DrawFont.Underline And Spacing > 0 Then HighestX += Spacing
+        DrawGraphics.Dispose()
         DrawBitmap.Dispose()
 
         DrawBitmap = New Bitmap(CInt(MeasureSize.Width + 0.5F) + 1 + Math.Max(Spacing, 0), _
@@ -225,6 +227,7 @@ Public Class ProportionalFont
 
         Width += 1
         DrawGraphics.Dispose()
+        DrawBitmap.Dispose()
 
         Return CharData
     End Function
@@ -242,6 +245,7 @@ Public Class ProportionalFont
         Dim DrawGraphics As Graphics = Graphics.FromImage(DrawBitmap)
         Dim MeasureSize As Drawing.SizeF = _
             DrawGraphics.MeasureString(Charset, DrawFont)
+        DrawGraphics.Dispose()
         DrawBitmap.Dispose()
         DrawBitmap = New Bitmap(CInt(MeasureSize.Width + 0.5F) + 1, _
                                 CInt(MeasureSize.Height + 0.5F) + 1)
@@ -264,6 +268,7 @@ Public Class ProportionalFont
             YStart = 0
             HighestY = DrawBitmap.Height - 1
         End If
+        DrawBitmap.Dispose()
         Return (HighestY - YStart) + 1
     End Function
 
@@ -391,7 +396,6 @@ Public Class ProportionalFont
             ' match the initial CurrentByte and consume a count.
             If X > 0 And CurrentByte = Data(X) Then
                 X += 1
-                If Data(X) = 255 Then Stop
                 For Y As Integer = 1 To CInt(Data(X))
                     ReturnData.Add(CurrentByte)
                 Next
@@ -578,6 +582,8 @@ Public Class ProportionalFont
                 ReturnValue = New ProportionalFont
                 Dim fileStream As New System.IO.FileStream(Filename, FileMode.Open, FileAccess.Read)
                 Reader = New System.IO.StreamReader(fileStream)
+                ' Nothing is left over from an earlier file that failed part way through a line.
+                DataByteLine = ""
                 ' The first line's comment holds "FontName, Size pt, flags, Threshold: n" as
                 ' SaveToFile writes it.
                 Dim SizeAndFont As String = Reader.ReadLine.Split(CChar("'"))(1)

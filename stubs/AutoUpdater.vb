@@ -1,6 +1,6 @@
 ' Stand-in for the AutoUpdater.NET library, which no package registry here serves. It holds
 ' only the two members that Form1 calls. Start reads the update feed, an XML file such as
-'   <item><version>1.1.0.0</version><url>http://host/FontConverter.exe</url></item>
+'   <item><version>1.1.0.0</version><url>https://host/FontConverter.exe</url></item>
 ' off the window's thread. When that version is newer than the running program's, it asks the
 ' user, downloads the file to the temp folder, starts it with Arguments and ends the program.
 ' A feed that can't be reached or read changes nothing and shows nothing.

@@ -219,7 +219,7 @@ Public Class FormTests
         Form.CheckBoxItalic.Checked = True
         Form.NumericUpDownSpacing.Value = 3
         Form.NumericUpDownFontConvertThreshold.Value = 100
-        Form.TextBoxCharsetRanges.Text = "65-67"
+        Form.TextBoxCharsetRanges.Text = "65-67, 130"
         Form.ListBoxCharset.SelectedIndex = 1
         Form.NumericUpDownCharConvertThreshold.Value = 200
         Dim Edited As ProportionalFont.CharData = UsedFont(Form).Chars(1)
@@ -239,9 +239,9 @@ Public Class FormTests
             Assert.False(Other.CheckBoxBold.Checked)
             Assert.Equal(3D, Other.NumericUpDownSpacing.Value)
             Assert.Equal(100D, Other.NumericUpDownFontConvertThreshold.Value)
-            Assert.Equal("ABC", Other.TextBoxCharset.Text)
-            Assert.Equal("65-67", Other.TextBoxCharsetRanges.Text)
-            Assert.Equal(3, Other.ListBoxCharset.Items.Count)
+            Assert.Equal("ABCé", Other.TextBoxCharset.Text)
+            Assert.Equal("65-67, 130", Other.TextBoxCharsetRanges.Text)
+            Assert.Equal(4, Other.ListBoxCharset.Items.Count)
             Assert.Equal(200, Opened.Chars(1).Threshold)
             Assert.Equal(Edited.PixelData, Opened.Chars(1).PixelData)
         End Using
