@@ -160,7 +160,7 @@ Public Class Form1
                         NewCharSetRanges += StartCode & "-" & EndCode - 1 & ", "
                     End If
                 End If
-                StartCode = MyEnc.GetBytes(TextBoxCharset.Text.Substring(i, 1))(0)
+                StartCode = ActualChar
             End If
             EndCode = ActualChar + 1
         Next
