@@ -84,10 +84,6 @@ Public Class Form1
             ElseIf oFontFamily.IsStyleAvailable(FontStyle.Italic) Then
                 oFont = New Drawing.Font(oFontFamily, 14, FontStyle.Italic)
             End If
-            Dim oListViewItem As New ListViewItem
-            oListViewItem.Font = oFont
-            oListViewItem.Text = oFont.FontFamily.Name
-
             ComboBoxFont.Items.Add(oFont)
         Next
     End Sub
@@ -178,12 +174,12 @@ Public Class Form1
     Private Sub TextBoxCharset_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxCharset.TextChanged
         If ChangeCharset Then
             ChangeCharset = False
-            Dim myCharsetPreviewsAddChars As String = ""
+            Dim myPreviewChars As String = ""
 
             'Preview unterstützt nur Zeichen in der Charset-Liste => unnötige entfernen
             For Each c As Char In TextBoxPreview.Text
                 If TextBoxCharset.Text.Contains(c) Then
-                    myCharsetPreviewsAddChars = myCharsetPreviewsAddChars & c
+                    myPreviewChars = myPreviewChars & c
                 End If
             Next c
             If TextBoxCharset.Text <> "" Then
@@ -203,9 +199,9 @@ Public Class Form1
             UpdatePreview()
             ChangeCharset = True
             If OldCharSet = TextBoxPreview.Text Then
-                myCharsetPreviewsAddChars = TextBoxCharset.Text
+                myPreviewChars = TextBoxCharset.Text
             End If
-            TextBoxPreview.Text = myCharsetPreviewsAddChars
+            TextBoxPreview.Text = myPreviewChars
             OldCharSet = TextBoxCharset.Text
         End If
 
@@ -275,9 +271,9 @@ Public Class Form1
             Else
                 NumericUpDownSpacing.Value = CType(SelectedFontInfo.Spacing, Decimal)
                 NumericUpDownFontConvertThreshold.Value = CType(SelectedFontInfo.Threshold, Decimal)
-                Dim actComboBoxActSelIte As Drawing.Font = New Drawing.Font(FontFamily, 14, Drawing.FontStyle.Regular)
-                If ComboBoxFont.Items.Contains(actComboBoxActSelIte) Then
-                    ComboBoxFont.SelectedItem = actComboBoxActSelIte
+                Dim FontItem As Drawing.Font = New Drawing.Font(FontFamily, 14, Drawing.FontStyle.Regular)
+                If ComboBoxFont.Items.Contains(FontItem) Then
+                    ComboBoxFont.SelectedItem = FontItem
                 Else
                     ComboBoxFont.SelectedItem = Nothing
                 End If
@@ -370,8 +366,6 @@ Public Class Form1
                 Dim WhiteBrush = Brushes.White
                 Dim GridColorPen = Pens.LightGray
 
-                Dim count1 As Integer = CharToEdit.PixelData.GetUpperBound(0)
-                Dim count2 As Integer = CharToEdit.PixelData.GetUpperBound(1)
                 Dim x1, y1 As Integer
                 For x As Integer = 0 To CharToEdit.Width - 1
                     For y As Integer = 0 To UsedFont.Height - 1
@@ -485,12 +479,11 @@ Public Class Form1
         With SaveFileDialogFont
             Dim ApplyExtension As String = IO.Path.GetExtension(SaveFileDialogFont.FileName)
             If ApplyExtension = "" Then ApplyExtension = ".inc"
-            Dim aH As String = NumericUpDownHeight.Value.ToString
-            Dim aN As String = UsedFont.FontName
-            If aH.EndsWith(",0") Or aH.EndsWith(".0") Then
-                aH = aH.Replace(",0", "").Replace(".0", "")
+            Dim SizeText As String = NumericUpDownHeight.Value.ToString
+            If SizeText.EndsWith(",0") Or SizeText.EndsWith(".0") Then
+                SizeText = SizeText.Replace(",0", "").Replace(".0", "")
             End If
-            .FileName = aN & "_" & aH & "pt"
+            .FileName = UsedFont.FontName & "_" & SizeText & "pt"
             If NumericUpDownHeight.Value.ToString.EndsWith(".0") Then .FileName = .FileName.Replace(".0", "")
             If CheckBoxBold.Checked Or CheckBoxItalic.Checked Or CheckBoxUnderline.Checked Then
                 .FileName += "_"
