@@ -417,17 +417,17 @@ Public Class ProportionalFont
         Dim BinaryFile As Boolean = (Not (Path.GetExtension(Filename).ToLower = ".inc"))
         Dim BytesUsed As Integer = 0
         Dim RLEDiff As Integer
-        Dim UseRLE As Integer = 0
+        Dim RLESavedBytes As Integer = 0
         Dim RLEDoesSomething As Boolean = False
         For Each CurrentChar In Chars
             CurrentChar.ByteData = ProportionalFont.CompressToByteArray(CurrentChar.PixelData)
             CurrentChar.RLEByteData = ProportionalFont.RLEEncode(CurrentChar.ByteData, RLEDiff)
-            UseRLE += RLEDiff
+            RLESavedBytes += RLEDiff
         Next
         ' Every RLE character carries one extra length byte, so RLE is chosen only when the
         ' total bytes saved exceed the character count. Example: 20 characters saving 25 bytes
         ' gives 25 - 20 > 0, so RLE is used.
-        If UseRLE - Charset.Length > 0 Then RLEDoesSomething = True
+        If RLESavedBytes - Charset.Length > 0 Then RLEDoesSomething = True
 
         Dim DataByte As Byte
         ' The flag byte is Spacing + 15, plus 0x20 when RLE is used. Example: Spacing 1 with
@@ -458,8 +458,8 @@ Public Class ProportionalFont
                         "Chars: " & Charset.Length.ToString, 80))
             TextWriter.WriteLine("' Charset: " & Charset)
             Dim OutputLine As String = ""
-            For Each Chacha In Chars
-                OutputLine = OutputLine & Asc(Chacha.Character) & ", "
+            For Each CurrentChar In Chars
+                OutputLine = OutputLine & Asc(CurrentChar.Character) & ", "
                 If OutputLine.Length >= 75 Then 'line position 80
                     ' CChar of ", " yields only the comma, so this trims trailing commas and
                     ' spaces.
@@ -478,27 +478,27 @@ Public Class ProportionalFont
             Else
                 BytesUsed += 3 + (Charset.Length * 2)
             End If
-            For Each Chacha As ProportionalFont.CharData In Chars
+            For Each CurrentChar As ProportionalFont.CharData In Chars
                 Dim SizeWithThreshold As String
-                If Chacha.Threshold = Threshold Then
+                If CurrentChar.Threshold = Threshold Then
                     SizeWithThreshold = ""
                 Else
-                    SizeWithThreshold = ", Threshold: " & Chacha.Threshold.ToString
+                    SizeWithThreshold = ", Threshold: " & CurrentChar.Threshold.ToString
                 End If
                 Dim OutputBytesCurrent() As Byte
                 If Not RLEDoesSomething Then
                     TextWriter.WriteLine(ProportionalFont.BascomCommentLine( _
-                                        "Data " & Chacha.Width.ToString, _
-                                        Chacha.Character & " " & _
-                                        Chacha.Width & "px" & SizeWithThreshold, 80))
-                    OutputBytesCurrent = Chacha.ByteData
+                                        "Data " & CurrentChar.Width.ToString, _
+                                        CurrentChar.Character & " " & _
+                                        CurrentChar.Width & "px" & SizeWithThreshold, 80))
+                    OutputBytesCurrent = CurrentChar.ByteData
                 Else
                     TextWriter.WriteLine(ProportionalFont.BascomCommentLine( _
-                                        "Data " & Chacha.Width.ToString & ", " & _
-                                        Chacha.RLEByteData.Length.ToString, _
-                                        Chacha.Character & " " & _
-                                        Chacha.Width & "px" & SizeWithThreshold, 80))
-                    OutputBytesCurrent = Chacha.RLEByteData
+                                        "Data " & CurrentChar.Width.ToString & ", " & _
+                                        CurrentChar.RLEByteData.Length.ToString, _
+                                        CurrentChar.Character & " " & _
+                                        CurrentChar.Width & "px" & SizeWithThreshold, 80))
+                    OutputBytesCurrent = CurrentChar.RLEByteData
                 End If
                 Dim HexCount As Integer = 0
                 OutputLine = ""
@@ -523,9 +523,9 @@ Public Class ProportionalFont
                 "Program space used: " & BytesUsed.ToString & " Bytes", 80))
             If RLEDoesSomething Then
                 If Not StatusLabel Is Nothing Then
-                    StatusLabel.Text = StatusLabel.Text & " (RLE: " & (-UseRLE).ToString & " Bytes)"
+                    StatusLabel.Text = StatusLabel.Text & " (RLE: " & (-RLESavedBytes).ToString & " Bytes)"
                 End If
-                TextWriter.Write(" (RLE: " & CStr(-UseRLE) & " Bytes)")
+                TextWriter.Write(" (RLE: " & CStr(-RLESavedBytes) & " Bytes)")
             End If
             TextWriter.Close()
         Else 'output binary font file
@@ -537,31 +537,31 @@ Public Class ProportionalFont
             ' CByte throws OverflowException above 255, so the character count, each width and
             ' each RLE length must stay within a byte.
             BinWriter.Write(CByte(Charset.Length))
-            For Each Chacha In Charset
+            For Each CurrentChar In Charset
                 ' Asc maps the character through the system ANSI code page.
-                BinWriter.Write(CByte(Asc(Chacha)))
+                BinWriter.Write(CByte(Asc(CurrentChar)))
             Next
             If RLEDoesSomething Then
                 BytesUsed += 3 + (Charset.Length * 3)
             Else
                 BytesUsed += 3 + (Charset.Length * 2)
             End If
-            For Each Chacha As ProportionalFont.CharData In Chars
-                BinWriter.Write(CByte(Chacha.Width)) 'width
+            For Each CurrentChar As ProportionalFont.CharData In Chars
+                BinWriter.Write(CByte(CurrentChar.Width)) 'width
                 If RLEDoesSomething Then
-                    BinWriter.Write(CByte(Chacha.RLEByteData.Length))
-                    BinWriter.Write(Chacha.RLEByteData)
-                    BytesUsed += Chacha.RLEByteData.Length
+                    BinWriter.Write(CByte(CurrentChar.RLEByteData.Length))
+                    BinWriter.Write(CurrentChar.RLEByteData)
+                    BytesUsed += CurrentChar.RLEByteData.Length
                 Else
-                    BinWriter.Write(Chacha.ByteData)
-                    BytesUsed += Chacha.ByteData.Length
+                    BinWriter.Write(CurrentChar.ByteData)
+                    BytesUsed += CurrentChar.ByteData.Length
                 End If
             Next
 
             If Not StatusLabel Is Nothing Then
                 StatusLabel.Text = StatusLabel.Text & ", Program Space used: " & _
                                     BytesUsed.ToString & " Bytes"
-                If RLEDoesSomething Then StatusLabel.Text = StatusLabel.Text & " (RLE: " & CStr(-UseRLE) & " Bytes)"
+                If RLEDoesSomething Then StatusLabel.Text = StatusLabel.Text & " (RLE: " & CStr(-RLESavedBytes) & " Bytes)"
             End If
             BinWriter.Close()
         End If
